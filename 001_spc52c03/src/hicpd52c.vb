@@ -52,7 +52,7 @@ Module hicpd52c
     ' ポートアクセス	
     Declare Function cp52c_rPortB Lib "hicpd52c.dll" (ByVal hDevID As Integer, ByVal nAdr As Short, ByRef byData As Byte) As Integer
     Declare Function cp52c_wPortB Lib "hicpd52c.dll" (ByVal hDevID As Integer, ByVal nAdr As Short, ByVal byData As Byte) As Integer
-    Declare Function cp52c_rPortW Lib "hicpd52c.dll" (ByVal hDevID As Integer, ByVal nAdr As Short, ByVal nData As Short) As Integer
+    Declare Function cp52c_rPortW Lib "hicpd52c.dll" (ByVal hDevID As Integer, ByVal nAdr As Short, ByRef nData As Short) As Integer
     Declare Function cp52c_wPortW Lib "hicpd52c.dll" (ByVal hDevID As Integer, ByVal nAdr As Short, ByVal nData As Short) As Integer
     ' DPRアクセス	
     Declare Function cp52c_rBufDW Lib "hicpd52c.dll" (ByVal hDevID As Integer, ByVal nAx As Short, ByRef lData As Integer) As Integer
