@@ -290,7 +290,7 @@ Module cp52cl1a
 
         iErr = cp52c_wReg(hDevID, axis, 158, iRegVal)
 
-        Return 0
+        Return iErr
 
 
     End Function
@@ -1378,12 +1378,12 @@ Module cp52cl1a
         If (axis And &HF) Then
             iErr = cp52c_wCmdW(hDevID, 0, CShort((axis And &HF) * &H100 Or 74))
         End If
-        If (axis And &HF0 And Not iErr) Then
+        If (axis And &HF0) <> 0 And iErr = 0 Then
             ' Multiplying the middle nibble by &H10 also lands it in bits 8-11. For example, mask
             ' &H30 gives &H300 Or 74, sent to axis 4.
             iErr = cp52c_wCmdW(hDevID, 4, CShort((axis And &HF0) * &H10 Or 74))
         End If
-        If (axis And &HF00 And Not iErr) Then
+        If (axis And &HF00) <> 0 And iErr = 0 Then
             ' The top nibble is already in bits 8-11, so it is only ORed with the command code and
             ' sent to axis 8.
             iErr = cp52c_wCmdW(hDevID, 8, CShort((axis And &HF00) Or 74))
@@ -1410,10 +1410,10 @@ Module cp52cl1a
         If (axis And &HF) Then
             iErr = cp52c_wCmdW(hDevID, 0, CShort((axis And &HF) * &H100 Or 73))
         End If
-        If (axis And &HF0 And Not iErr) Then
+        If (axis And &HF0) <> 0 And iErr = 0 Then
             iErr = cp52c_wCmdW(hDevID, 4, CShort((axis And &HF0) * &H10 Or 73))
         End If
-        If (axis And &HF00 And Not iErr) Then
+        If (axis And &HF00) <> 0 And iErr = 0 Then
             iErr = cp52c_wCmdW(hDevID, 8, CShort((axis And &HF00) Or 73))
         End If
 
@@ -1439,10 +1439,10 @@ Module cp52cl1a
         If (axis And &HF) Then
             iErr = cp52c_wCmdW(hDevID, 0, CShort((axis And &HF) * &H100 Or 5))
         End If
-        If (axis And &HF0 And Not iErr) Then
+        If (axis And &HF0) <> 0 And iErr = 0 Then
             iErr = cp52c_wCmdW(hDevID, 4, CShort((axis And &HF0) * &H10 Or 5))
         End If
-        If (axis And &HF00 And Not iErr) Then
+        If (axis And &HF00) <> 0 And iErr = 0 Then
             iErr = cp52c_wCmdW(hDevID, 8, CShort((axis And &HF00) Or 5))
         End If
 
@@ -1518,6 +1518,7 @@ Module cp52cl1a
 
         ' Command 7 goes to axis 0 once, after all twelve axes are prepared.
         iError = cp52c_wCmdW(hDevID, 0, 7)
+        If iError Then Return iError
 
         For i = 0 To 12
 
@@ -1603,6 +1604,7 @@ Module cp52cl1a
         Next i
 
         iError = cp52c_wCmdW(hDevID, 0, 7)
+        If iError Then Return iError
 
         For i = 0 To 12
 
@@ -1682,6 +1684,7 @@ Module cp52cl1a
                     iErr = cp52c_wReg(hDevID, i, 151, iRegVal)
                     If iErr Then Return iErr
                     iErr = cp52c_wCmdW(hDevID, i, 83)
+                    If iErr Then Return iErr
                 Else
 
                     iErr = cp52c_rReg(hDevID, i, 215, tmp(i))
@@ -1698,6 +1701,7 @@ Module cp52cl1a
             ' Command 6 goes to axis 0 once, after every axis has been armed or disarmed, so all
             ' selected groups start from the same command.
             iErr = cp52c_wCmdW(hDevID, 0, 6)
+            If iErr Then Return iErr
 
             For i = 0 To 11
                 If axis And ax_code(i) Then
@@ -1770,6 +1774,7 @@ Module cp52cl1a
                     iErr = cp52c_wReg(hDevID, i, 151, iRegVal)
                     If iErr Then Return iErr
                     iErr = cp52c_wCmdW(hDevID, i, 81)
+                    If iErr Then Return iErr
                 Else
 
                     iErr = cp52c_rReg(hDevID, i, 215, tmp(i))
@@ -1784,6 +1789,7 @@ Module cp52cl1a
             Next i
 
             iErr = cp52c_wCmdW(hDevID, 0, 6)
+            If iErr Then Return iErr
 
             For i = 0 To 11
                 If axis And ax_code(i) Then
@@ -1856,6 +1862,7 @@ Module cp52cl1a
                     iErr = cp52c_wReg(hDevID, i, 151, iRegVal)
                     If iErr Then Return iErr
                     iErr = cp52c_wCmdW(hDevID, i, 80)
+                    If iErr Then Return iErr
                 Else
 
                     iErr = cp52c_rReg(hDevID, i, 215, tmp(i))
@@ -1870,6 +1877,7 @@ Module cp52cl1a
             Next i
 
             iErr = cp52c_wCmdW(hDevID, 0, 6)
+            If iErr Then Return iErr
 
             For i = 0 To 11
                 If axis And ax_code(i) Then
@@ -1942,6 +1950,7 @@ Module cp52cl1a
                     iErr = cp52c_wReg(hDevID, i, 151, iRegVal)
                     If iErr Then Return iErr
                     iErr = cp52c_wCmdW(hDevID, i, 82)
+                    If iErr Then Return iErr
                 Else
 
                     iErr = cp52c_rReg(hDevID, i, 215, tmp(i))
@@ -1956,6 +1965,7 @@ Module cp52cl1a
             Next i
 
             iErr = cp52c_wCmdW(hDevID, 0, 6)
+            If iErr Then Return iErr
 
             For i = 0 To 11
                 If axis And ax_code(i) Then
@@ -2010,7 +2020,7 @@ Module cp52cl1a
 
     Function hcp52c_PMOn(ByVal hDevID As Int32, ByVal axis As Int16) As Int32
 
-        If axis <= 0 Or axis > &HFFF Then
+        If axis <= 0 Or axis > &HF Then
             Return 256
         End If
 

@@ -27,6 +27,7 @@ Public Class Cp52cl1aTests
         Assert.Equal(2000, Reg(0, 194))
         Assert.Equal(256, hcp52c_SetEventMask(h, 0, &H40000))
         Assert.Equal(256, hcp52c_DecStop(h, &H1000))
+        Assert.Equal(256, hcp52c_PMOn(h, &HF0))
         Assert.Equal(256, hcp52c_ReadCtr(h, 0, 5, count))
         Assert.Equal(5, count)
 
