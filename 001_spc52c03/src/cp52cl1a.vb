@@ -782,7 +782,7 @@ Module cp52cl1a
     Function hcp52c_ReadErrorSts(ByVal hDevID As Int32, ByVal axis As Int16, _
         ByRef ests As Int32) As Int32
 
-        Dim iErr As Int32
+        Dim iRegVal As Int32
         Dim iError As Int32
 
         ' Verify the input parameters
@@ -790,10 +790,10 @@ Module cp52cl1a
             Return 256
         End If
 
-        iError = cp52c_rReg(hDevID, axis, 242, iErr)
+        iError = cp52c_rReg(hDevID, axis, 242, iRegVal)
         If iError Then Return iError
 
-        ests = iErr
+        ests = iRegVal
 
         Return 0
 
@@ -802,7 +802,7 @@ Module cp52cl1a
     Function hcp52c_ReadEventSts(ByVal hDevID As Int32, ByVal axis As Int16, _
         ByRef ists As Int32) As Int32
 
-        Dim iErr As Int32
+        Dim iRegVal As Int32
         Dim iError As Int32
 
         ' Verify the input parameters
@@ -810,10 +810,10 @@ Module cp52cl1a
             Return 256
         End If
 
-        iError = cp52c_rReg(hDevID, axis, 243, iErr)
+        iError = cp52c_rReg(hDevID, axis, 243, iRegVal)
         If iError Then Return iError
 
-        ists = iErr
+        ists = iRegVal
 
         Return 0
 
@@ -842,7 +842,7 @@ Module cp52cl1a
     Function hcp52c_ReadExSts(ByVal hDevID As Int32, ByVal axis As Int16, _
         ByRef exsts As Int32) As Int32
 
-        Dim iErr As Int32
+        Dim iRegVal As Int32
         Dim iError As Int32
 
         ' Verify the input parameters
@@ -850,10 +850,10 @@ Module cp52cl1a
             Return 256
         End If
 
-        iError = cp52c_rReg(hDevID, axis, 241, iErr)
+        iError = cp52c_rReg(hDevID, axis, 241, iRegVal)
         If iError Then Return iError
 
-        exsts = iErr
+        exsts = iRegVal
 
         Return 0
 
@@ -862,7 +862,7 @@ Module cp52cl1a
     Function hcp52c_ReadSpd(ByVal hDevID As Int32, ByVal axis As Int16, _
         ByRef spd As Int32) As Int32
 
-        Dim iErr As Int32
+        Dim iRegVal As Int32
         Dim iError As Int32
 
         ' Verify the input parameters
@@ -870,10 +870,10 @@ Module cp52cl1a
             Return 256
         End If
 
-        iError = cp52c_rReg(hDevID, axis, 245, iErr)
+        iError = cp52c_rReg(hDevID, axis, 245, iRegVal)
         If iError Then Return iError
 
-        spd = iErr
+        spd = iRegVal
 
         Return 0
 
@@ -882,7 +882,7 @@ Module cp52cl1a
     Function hcp52c_ReadCtr(ByVal hDevID As Int32, ByVal axis As Int16, _
         ByVal selctr As Int16, ByRef count As Int32) As Int32
 
-        Dim iErr As Int32
+        Dim iRegVal As Int32
         Dim iError As Int32
 
         ' Verify the input parameters
@@ -895,10 +895,10 @@ Module cp52cl1a
         End If
 
         ' Counters 1 to 4 are read from registers 227 to 230.
-        iError = cp52c_rReg(hDevID, axis, 226 + selctr, iErr)
+        iError = cp52c_rReg(hDevID, axis, 226 + selctr, iRegVal)
         If iError Then Return iError
 
-        count = iErr
+        count = iRegVal
 
         Return 0
 
@@ -2050,11 +2050,11 @@ Module cp52cl1a
     ''' 4915200. Example: dwtime 100, fh 2000, fl 200 and both flags 0 give 4915200 × 0.1 / 1800 − 1
     ''' ≈ 272.1, so the rate is 272.
     ''' </summary>
-    Function hcp52c_CalAccRate(ByRef rate_Renamed As Int32, ByVal dwtime As Int32, ByVal fh As Int32, _
+    Function hcp52c_CalAccRate(ByRef rate As Int32, ByVal dwtime As Int32, ByVal fh As Int32, _
         ByVal fl As Int32, ByVal pro As Short, ByVal s As Short) As Int32
 
         Dim value As Double ' result number
-        Dim time_Renamed As Double
+        Dim time As Double
 
         If fh = 0 Then        ' Error handling added 8/23
             Return 256
@@ -2070,34 +2070,34 @@ Module cp52cl1a
         End If
 
         ' dwtime is taken in milliseconds, so 500 becomes 0.5 s.
-        time_Renamed = dwtime / 1000.0
+        time = dwtime / 1000.0
 
         If Not (s = 0) Then
             ' Example with s = 100 and the same values: span is 2000, and 4915200 × 0.1 / 2000 − 1
             ' = 244.76, which rounds to 245.
-            value = time_Renamed / Math.Abs(fh - fl + 2 * s)
+            value = time / Math.Abs(fh - fl + 2 * s)
             value = 4915200.0 * value - 1
             ' CInt throws OverflowException when value is beyond the Int32 range, so a very large
             ' dwtime fails here before reaching the 65535 check.
-            rate_Renamed = CInt(value)
+            rate = CInt(value)
         Else
             If Not (pro = 0) Then
-                value = time_Renamed / Math.Abs(fh - fl)
+                value = time / Math.Abs(fh - fl)
                 ' Example with pro nonzero and s = 0: 2457600 × 0.1 / 1800 − 1 ≈ 135.5, which
                 ' rounds to 136. CInt rounds to nearest, with exact halves going to the even
                 ' number.
                 value = 2457600.0 * value - 1
-                rate_Renamed = CInt(value)
+                rate = CInt(value)
             Else
-                value = time_Renamed / Math.Abs(fh - fl)
+                value = time / Math.Abs(fh - fl)
                 value = 4915200.0 * value - 1
-                rate_Renamed = CInt(value)
+                rate = CInt(value)
             End If
         End If
 
-        ' rate_Renamed has already been assigned, so the caller's variable holds the out-of-range
+        ' rate has already been assigned, so the caller's variable holds the out-of-range
         ' value even when 256 is returned.
-        If rate_Renamed > 65535 Or rate_Renamed <= 0 Then
+        If rate > 65535 Or rate <= 0 Then
             Return 256
         End If
 
