@@ -568,7 +568,7 @@ Module cp52cl1a
 
         iRegVal = iRegVal And Not &HF0
         ' Multiplying by &H10 places count in bits 4-7, for example count 5 becomes &H50.
-        iRegVal = CInt(iRegVal Or (count * &H10))
+        iRegVal = iRegVal Or (count * &H10)
 
         iErr = cp52c_wReg(hDevID, axis, 158, iRegVal)
         If iErr Then Return iErr
@@ -1679,7 +1679,7 @@ Module cp52cl1a
                     iErr = cp52c_rReg(hDevID, i, 215, tmp(i))
                     If iErr Then Return iErr
 
-                    iRegVal = CInt(tmp(i) Or &H40000)
+                    iRegVal = tmp(i) Or &H40000
 
                     iErr = cp52c_wReg(hDevID, i, 151, iRegVal)
                     If iErr Then Return iErr
@@ -1769,7 +1769,7 @@ Module cp52cl1a
                     iErr = cp52c_rReg(hDevID, i, 215, tmp(i))
                     If iErr Then Return iErr
 
-                    iRegVal = CInt(tmp(i) Or &H40000)
+                    iRegVal = tmp(i) Or &H40000
 
                     iErr = cp52c_wReg(hDevID, i, 151, iRegVal)
                     If iErr Then Return iErr
@@ -1857,7 +1857,7 @@ Module cp52cl1a
                     iErr = cp52c_rReg(hDevID, i, 215, tmp(i))
                     If iErr Then Return iErr
 
-                    iRegVal = CInt(tmp(i) Or &H40000)
+                    iRegVal = tmp(i) Or &H40000
 
                     iErr = cp52c_wReg(hDevID, i, 151, iRegVal)
                     If iErr Then Return iErr
@@ -1945,7 +1945,7 @@ Module cp52cl1a
                     iErr = cp52c_rReg(hDevID, i, 215, tmp(i))
                     If iErr Then Return iErr
 
-                    iRegVal = CInt(tmp(i) Or &H40000)
+                    iRegVal = tmp(i) Or &H40000
 
                     iErr = cp52c_wReg(hDevID, i, 151, iRegVal)
                     If iErr Then Return iErr

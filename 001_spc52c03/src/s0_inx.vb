@@ -73,10 +73,7 @@ SetHandler:
 
     Private Sub s0_inx_FormClosing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
-        Dim cancel As Short = CShort(e.Cancel)
-
         Dispose()
-        e.Cancel = CBool(cancel)
 
     End Sub
 
@@ -88,7 +85,6 @@ SetHandler:
     End Sub
 
     Private Sub OprMode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OprMode.Click
-        Dim indx As New s0_inx 'スタートアップ画面
         Dim devOpn As New s1_dev 'デバイスオープン画面
         Dim rltOrg As New s2_org '原点復帰動作画面
         Dim cntFed As New s3_cnt '連続送り動作画面

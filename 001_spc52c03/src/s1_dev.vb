@@ -16,9 +16,7 @@ Partial Public Class s1_dev
     End Sub
 
     Private Sub s1_dev_FormClosing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim Cancel As Short = e.Cancel
         Me.Dispose() 'VB編集
-        e.Cancel = Cancel
 
     End Sub
 

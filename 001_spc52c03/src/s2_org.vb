@@ -17,9 +17,7 @@ Partial Public Class s2_org
     End Sub
 
     Private Sub s2_org_FormClosing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim Cancel As Short = e.Cancel
         Me.Dispose()
-        e.Cancel = Cancel
 
     End Sub
 

@@ -16,9 +16,7 @@ Partial Public Class s3_cnt
     End Sub
 
     Private Sub s3_cnt_FormClosing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim Cancel As Short = e.Cancel
         Me.Dispose()
-        e.Cancel = Cancel
 
     End Sub
 

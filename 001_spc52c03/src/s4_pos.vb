@@ -15,9 +15,7 @@ Partial Public Class s4_pos
     End Sub
 
     Private Sub s4_pos_FormClosing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim Cancel As Short = e.Cancel
         Me.Dispose()
-        e.Cancel = Cancel
 
     End Sub
 

@@ -14,9 +14,7 @@ Partial Public Class s5_lin
     End Sub
 
     Private Sub s5_lin_FormClosing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim Cancel As Short = e.Cancel
         Me.Dispose()
-        e.Cancel = Cancel
 
     End Sub
 
