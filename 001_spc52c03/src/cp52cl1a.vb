@@ -173,11 +173,11 @@ Module cp52cl1a
         iError = cp52c_wPortW(iDevID, CP52C_FIL_PRT, 0)
         iErr = iErr Or iError
         '
-        iError = cp52c_wCmdW(iDevID, 0, 4)
+        iError = cp52c_wCmdW(iDevID, X1_AX, 4)
         iErr = iErr Or iError
-        iError = cp52c_wCmdW(iDevID, 4, 4)
+        iError = cp52c_wCmdW(iDevID, X2_AX, 4)
         iErr = iErr Or iError
-        iError = cp52c_wCmdW(iDevID, 8, 4)
+        iError = cp52c_wCmdW(iDevID, X3_AX, 4)
         iErr = iErr Or iError
 
         '
@@ -1376,17 +1376,17 @@ Module cp52cl1a
         ' 8-11 of the command word. For example, mask &H5 (X1 and Z1) gives &H500 Or 74 = &H54A,
         ' sent to axis 0.
         If (axis And &HF) Then
-            iErr = cp52c_wCmdW(hDevID, 0, CShort((axis And &HF) * &H100 Or 74))
+            iErr = cp52c_wCmdW(hDevID, X1_AX, CShort((axis And &HF) * &H100 Or 74))
         End If
         If (axis And &HF0) <> 0 And iErr = 0 Then
             ' Multiplying the middle nibble by &H10 also lands it in bits 8-11. For example, mask
             ' &H30 gives &H300 Or 74, sent to axis 4.
-            iErr = cp52c_wCmdW(hDevID, 4, CShort((axis And &HF0) * &H10 Or 74))
+            iErr = cp52c_wCmdW(hDevID, X2_AX, CShort((axis And &HF0) * &H10 Or 74))
         End If
         If (axis And &HF00) <> 0 And iErr = 0 Then
             ' The top nibble is already in bits 8-11, so it is only ORed with the command code and
             ' sent to axis 8.
-            iErr = cp52c_wCmdW(hDevID, 8, CShort((axis And &HF00) Or 74))
+            iErr = cp52c_wCmdW(hDevID, X3_AX, CShort((axis And &HF00) Or 74))
         End If
 
         Return iErr
@@ -1408,13 +1408,13 @@ Module cp52cl1a
         End If
 
         If (axis And &HF) Then
-            iErr = cp52c_wCmdW(hDevID, 0, CShort((axis And &HF) * &H100 Or 73))
+            iErr = cp52c_wCmdW(hDevID, X1_AX, CShort((axis And &HF) * &H100 Or 73))
         End If
         If (axis And &HF0) <> 0 And iErr = 0 Then
-            iErr = cp52c_wCmdW(hDevID, 4, CShort((axis And &HF0) * &H10 Or 73))
+            iErr = cp52c_wCmdW(hDevID, X2_AX, CShort((axis And &HF0) * &H10 Or 73))
         End If
         If (axis And &HF00) <> 0 And iErr = 0 Then
-            iErr = cp52c_wCmdW(hDevID, 8, CShort((axis And &HF00) Or 73))
+            iErr = cp52c_wCmdW(hDevID, X3_AX, CShort((axis And &HF00) Or 73))
         End If
 
         Return iErr
@@ -1437,13 +1437,13 @@ Module cp52cl1a
 
 
         If (axis And &HF) Then
-            iErr = cp52c_wCmdW(hDevID, 0, CShort((axis And &HF) * &H100 Or 5))
+            iErr = cp52c_wCmdW(hDevID, X1_AX, CShort((axis And &HF) * &H100 Or 5))
         End If
         If (axis And &HF0) <> 0 And iErr = 0 Then
-            iErr = cp52c_wCmdW(hDevID, 4, CShort((axis And &HF0) * &H10 Or 5))
+            iErr = cp52c_wCmdW(hDevID, X2_AX, CShort((axis And &HF0) * &H10 Or 5))
         End If
         If (axis And &HF00) <> 0 And iErr = 0 Then
-            iErr = cp52c_wCmdW(hDevID, 8, CShort((axis And &HF00) Or 5))
+            iErr = cp52c_wCmdW(hDevID, X3_AX, CShort((axis And &HF00) Or 5))
         End If
 
         Return iErr
@@ -1517,7 +1517,7 @@ Module cp52cl1a
         Next i
 
         ' Command 7 goes to axis 0 once, after all twelve axes are prepared.
-        iError = cp52c_wCmdW(hDevID, 0, 7)
+        iError = cp52c_wCmdW(hDevID, X1_AX, 7)
         If iError Then Return iError
 
         For i = 0 To 12
@@ -1603,7 +1603,7 @@ Module cp52cl1a
             End If
         Next i
 
-        iError = cp52c_wCmdW(hDevID, 0, 7)
+        iError = cp52c_wCmdW(hDevID, X1_AX, 7)
         If iError Then Return iError
 
         For i = 0 To 12
@@ -1659,15 +1659,15 @@ Module cp52cl1a
         If (axis And &HFF0) = 0 Then
             ' Select buf_x, use shift command
             cmd = CShort(axis * &H100 Or 83)
-            iErr = cp52c_wCmdW(hDevID, 0, cmd)
+            iErr = cp52c_wCmdW(hDevID, X1_AX, cmd)
         ElseIf (axis And &HF0F) = 0 Then
             ' Select buf_y, use shift command
             cmd = CShort(axis * &H10 Or 83)
-            iErr = cp52c_wCmdW(hDevID, 4, cmd)
+            iErr = cp52c_wCmdW(hDevID, X2_AX, cmd)
         ElseIf (axis And &HFF) = 0 Then
             ' Select buf_z, direct command
             cmd = axis Or 83
-            iErr = cp52c_wCmdW(hDevID, 8, cmd)
+            iErr = cp52c_wCmdW(hDevID, X3_AX, cmd)
         Else
 
             ' Check how many axis is specified
@@ -1700,7 +1700,7 @@ Module cp52cl1a
 
             ' Command 6 goes to axis 0 once, after every axis has been armed or disarmed, so all
             ' selected groups start from the same command.
-            iErr = cp52c_wCmdW(hDevID, 0, 6)
+            iErr = cp52c_wCmdW(hDevID, X1_AX, 6)
             If iErr Then Return iErr
 
             For i = 0 To 11
@@ -1751,15 +1751,15 @@ Module cp52cl1a
         If (axis And &HFF0) = 0 Then
             ' Select buf_x, use shift command
             cmd = CShort(axis * &H100 Or 81)
-            iErr = cp52c_wCmdW(hDevID, 0, cmd)
+            iErr = cp52c_wCmdW(hDevID, X1_AX, cmd)
         ElseIf (axis And &HF0F) = 0 Then
             ' Select buf_y, use shift command
             cmd = CShort(axis * &H10 Or 81)
-            iErr = cp52c_wCmdW(hDevID, 4, cmd)
+            iErr = cp52c_wCmdW(hDevID, X2_AX, cmd)
         ElseIf (axis And &HFF) = 0 Then
             ' Select buf_z, direct command
             cmd = axis Or 81
-            iErr = cp52c_wCmdW(hDevID, 8, cmd)
+            iErr = cp52c_wCmdW(hDevID, X3_AX, cmd)
         Else
 
             ' Check how many axis is specified
@@ -1788,7 +1788,7 @@ Module cp52cl1a
 
             Next i
 
-            iErr = cp52c_wCmdW(hDevID, 0, 6)
+            iErr = cp52c_wCmdW(hDevID, X1_AX, 6)
             If iErr Then Return iErr
 
             For i = 0 To 11
@@ -1839,15 +1839,15 @@ Module cp52cl1a
         If (axis And &HFF0) = 0 Then
             ' Select buf_x, use shift command
             cmd = CShort(axis * &H100 Or 80)
-            iErr = cp52c_wCmdW(hDevID, 0, cmd)
+            iErr = cp52c_wCmdW(hDevID, X1_AX, cmd)
         ElseIf (axis And &HF0F) = 0 Then
             ' Select buf_y, use shift command
             cmd = CShort(axis * &H10 Or 80)
-            iErr = cp52c_wCmdW(hDevID, 4, cmd)
+            iErr = cp52c_wCmdW(hDevID, X2_AX, cmd)
         ElseIf (axis And &HFF) = 0 Then
             ' Select buf_z, direct command
             cmd = axis Or 80
-            iErr = cp52c_wCmdW(hDevID, 8, cmd)
+            iErr = cp52c_wCmdW(hDevID, X3_AX, cmd)
         Else
 
             ' Check how many axis is specified
@@ -1876,7 +1876,7 @@ Module cp52cl1a
 
             Next i
 
-            iErr = cp52c_wCmdW(hDevID, 0, 6)
+            iErr = cp52c_wCmdW(hDevID, X1_AX, 6)
             If iErr Then Return iErr
 
             For i = 0 To 11
@@ -1927,15 +1927,15 @@ Module cp52cl1a
         If (axis And &HFF0) = 0 Then
             ' Select buf_x, use shift command
             cmd = CShort(axis * &H100 Or 82)
-            iErr = cp52c_wCmdW(hDevID, 0, cmd)
+            iErr = cp52c_wCmdW(hDevID, X1_AX, cmd)
         ElseIf (axis And &HF0F) = 0 Then
             ' Select buf_y, use shift command
             cmd = CShort(axis * &H10 Or 82)
-            iErr = cp52c_wCmdW(hDevID, 4, cmd)
+            iErr = cp52c_wCmdW(hDevID, X2_AX, cmd)
         ElseIf (axis And &HFF) = 0 Then
             ' Select buf_z, direct command
             cmd = axis Or 82
-            iErr = cp52c_wCmdW(hDevID, 8, cmd)
+            iErr = cp52c_wCmdW(hDevID, X3_AX, cmd)
         Else
 
             ' Check how many axis is specified
@@ -1964,7 +1964,7 @@ Module cp52cl1a
 
             Next i
 
-            iErr = cp52c_wCmdW(hDevID, 0, 6)
+            iErr = cp52c_wCmdW(hDevID, X1_AX, 6)
             If iErr Then Return iErr
 
             For i = 0 To 11
@@ -1987,7 +1987,7 @@ Module cp52cl1a
             Return 256
         End If
         Dim iErr As Int32
-        iErr = cp52c_wCmdW(hDevID, 0, CShort((axis And &HF) * &H100 Or 24))
+        iErr = cp52c_wCmdW(hDevID, X1_AX, CShort((axis And &HF) * &H100 Or 24))
         Return iErr
     End Function
 
@@ -1996,7 +1996,7 @@ Module cp52cl1a
             Return 256
         End If
         Dim iErr As Int32
-        iErr = cp52c_wCmdW(hDevID, 0, CShort((axis And &HF) * &H100 Or 16))
+        iErr = cp52c_wCmdW(hDevID, X1_AX, CShort((axis And &HF) * &H100 Or 16))
         Return iErr
     End Function
 
@@ -2005,7 +2005,7 @@ Module cp52cl1a
             Return 256
         End If
         Dim iErr As Int32
-        iErr = cp52c_wCmdW(hDevID, 0, CShort((axis And &HF) * &H100 Or 25))
+        iErr = cp52c_wCmdW(hDevID, X1_AX, CShort((axis And &HF) * &H100 Or 25))
         Return iErr
     End Function
 
@@ -2014,7 +2014,7 @@ Module cp52cl1a
             Return 256
         End If
         Dim iErr As Int32
-        iErr = cp52c_wCmdW(hDevID, 0, CShort((axis And &HF) * &H100 Or 17))
+        iErr = cp52c_wCmdW(hDevID, X1_AX, CShort((axis And &HF) * &H100 Or 17))
         Return iErr
     End Function
 
@@ -2025,7 +2025,7 @@ Module cp52cl1a
         End If
 
         Dim iErr As Int32
-        iErr = cp52c_wCmdW(hDevID, 0, CShort((axis And &HF) * &H100 Or 16))
+        iErr = cp52c_wCmdW(hDevID, X1_AX, CShort((axis And &HF) * &H100 Or 16))
 
         Return iErr
 
@@ -2038,7 +2038,7 @@ Module cp52cl1a
         End If
 
         Dim iErr As Int32
-        iErr = cp52c_wCmdW(hDevID, 0, CShort((axis And &HF) * &H100 Or 24))
+        iErr = cp52c_wCmdW(hDevID, X1_AX, CShort((axis And &HF) * &H100 Or 24))
 
         Return iErr
 
